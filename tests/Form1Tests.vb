@@ -57,9 +57,10 @@ Public Class Form1Tests
     <InlineData("game2.exe", "D3D9", True)>
     <InlineData("game.exe", "D3D8", False)>
     Public Sub LoadSetsCheckboxesFromFirstSection(game As String, renderer As String, checked As Boolean)
-        ' The second section holds the other values: only the first one counts.
-        File.WriteAllText(IniFile, GamesIni(game, renderer).Replace("[4178_2]" & vbLf & "LauncherExe=" & game,
-                                                                    "[4178_2]" & vbLf & "LauncherExe=game3.exe"))
+        ' The second section holds the opposite values: only the first one counts.
+        File.WriteAllText(IniFile, "[4178_1]" & vbLf & "LauncherExe=" & game & vbLf & "InGameRenderer=" & renderer & vbLf &
+                                   "[4178_2]" & vbLf & "LauncherExe=" & If(checked, "game.exe", "game2.exe") & vbLf &
+                                   "InGameRenderer=" & If(checked, "D3D8", "D3D9") & vbLf)
         ShowForm()
         For Each name In {"chkRGInstalled", "chkDX9Installed"}
             Assert.Equal(checked, Find(Of CheckBox)(name).Checked)
@@ -115,11 +116,11 @@ Public Class Form1Tests
             Find(Of Button)("btnRestartXfire").PerformClick()
             Assert.True(old.HasExited)
             ' The new client may take a moment to be listed under its own name.
-            Dim running = Process.GetProcessesByName("xfire")
+            Dim running As Process() = {}
             For tries = 1 To 50
+                running = Process.GetProcessesByName("xfire")
                 If running.Length > 0 Then Exit For
                 Threading.Thread.Sleep(100)
-                running = Process.GetProcessesByName("xfire")
             Next
             Assert.Single(running)
             Assert.NotEqual(old.Id, running(0).Id)
