@@ -15,6 +15,7 @@ Public Class Reg
             ' A missing key leaves RegKey as Nothing, so this throws and the Catch returns an
             ' empty string.
             RegValue = CStr(RegKey.GetValue(Key))
+            RegKey.Close()
             Return RegValue
         Catch ex As Exception
             Return ""
