@@ -52,8 +52,8 @@ Public Class Form1
         btnRestartXfire.Visible = False
         lblMsg.Text = "Patching..."
 
-        Dim game As [String] = "game.exe"
-        Dim [lib] As [String] = "D3D8"
+        Dim game As String = "game.exe"
+        Dim [lib] As String = "D3D8"
 
         pbPatch.Value = 0
         Dim pbMax As Integer = pbPatch.Maximum
