@@ -56,13 +56,12 @@ Public Class Form1
         Dim [lib] As String = "D3D8"
 
         pbPatch.Value = 0
-        Dim pbMax As Integer = pbPatch.Maximum
         Dim pbInc As Integer
         Dim pbDivider As Integer = 5
 
         ' The five writes below each add pbInc, so 5 × pbInc must not exceed Maximum or setting
         ' Value throws. The default Maximum of 100 gives 20.
-        pbInc = Math.Round(pbMax / pbDivider, 0)
+        pbInc = Math.Round(pbPatch.Maximum / pbDivider, 0)
 
         If chkRGInstalled.Checked Then
             game = "game2.exe"
